@@ -169,7 +169,8 @@ Public Class Form1
 
     Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
 
-        Exit_sub()
+        ' Application.Exit in Exit_sub raises this event again; that closing has already saved.
+        If e.CloseReason <> CloseReason.ApplicationExitCall Then Exit_sub()
 
     End Sub
 

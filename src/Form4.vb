@@ -177,15 +177,11 @@ Public Class Form4
             If .Rows.Count > 0 Then
                 .Columns.Clear()                                                '列のクリア
                 .DataSource = Nothing
-                .DefaultCellStyle = Nothing                                     'DefaultCellStyleをクリア
-                .RowHeadersDefaultCellStyle = Nothing                           'RowHeadersDefaultCellStyleをクリア)  行ヘッダー右から二つ目
                 .RowHeadersVisible = True                                      '行ヘッダー表示
                 .RowTemplate.Height = 21                                        '行高さ
-                .ColumnHeadersDefaultCellStyle = Nothing                        '列ヘッダーのDefaultCellStyleをクリア
                 .ColumnHeadersVisible = True
                 .ColumnHeadersHeight = 23                                       '列ヘッダー行の高さ
                 .TopLeftHeaderCell = Nothing                                    '列ヘッダー行と行ヘッダー列との交差部分
-                .AlternatingRowsDefaultCellStyle = Nothing                      'AlternatingRowsDefaultCellStyleをクリア
                 .AdvancedCellBorderStyle.All = DataGridViewAdvancedCellBorderStyle.Single
                 .GridColor = SystemColors.ControlDark
                 .Refresh()                                                      '再表示

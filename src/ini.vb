@@ -27,7 +27,8 @@ Module ini
     Sub PutIni(ByVal ApName As String, ByVal KeyName As String, ByVal Param As _
        String, ByVal Filename As String)
 
-        WritePrivateProfileString(ApName, KeyName, Param, Filename)
+        ' A setting that was never set is written as an empty value.
+        WritePrivateProfileString(ApName, KeyName, If(Param, ""), Filename)
 
     End Sub
 
