@@ -491,14 +491,17 @@ Public Class Form1
                         ' "20M" becomes "20m".
                         band_adi = band_c.ToLower
 
-                        If Trim(tx_pwr_log) <> "" Then
-                            tx_pwr_adi = "<tx_pwr:" & Len(tx_pwr_log).ToString & ">" & tx_pwr_log & " "
+                        tx_pwr_adi = ""
+                        comment_adi = ""
+                        name_adi = ""
+                        If Trim(power_log) <> "" Then
+                            tx_pwr_adi = "<tx_pwr:" & Len(power_log).ToString & ">" & power_log & " "
                         End If
-                        If Trim(comment_log) <> "" Then
-                            comment_adi = "<comment:" & Len(comment_log).ToString & ">" & comment_log & " "
+                        If Trim(comments_log) <> "" Then
+                            comment_adi = "<comment:" & Len(comments_log).ToString & ">" & comments_log & " "
                         End If
-                        If Trim(name_log) <> "" Then
-                            name_adi = "<name:" & Len(name_log).ToString & ">" & name_log & " "
+                        If Trim(his_name_log) <> "" Then
+                            name_adi = "<name:" & Len(his_name_log).ToString & ">" & his_name_log & " "
                         End If
 
                         adif_tmp1 = ""
@@ -694,7 +697,8 @@ Public Class Form1
                 band_c = "6CM"
                 freq_ = "5600"
             Case 10000 To 10250
-                band = "10100"
+                band_c = "3CM"
+                freq_ = "10100"
             ' No matching range leaves the band empty, which is then written as "<band:0>".
             Case Else
                 band_c = ""

@@ -194,6 +194,7 @@ Public Class Form4
         Dim objReader As New System.IO.StreamReader(in_name, System.Text.Encoding.Default)
 
         fp = 0
+        check_callsign_empty_ary.Clear()
         check_callsign_empty_ary_rec = 0
         Do Until objReader.Peek() = -1
             tmp = objReader.ReadLine()
@@ -247,7 +248,7 @@ Public Class Form4
                 End If
 
                 If Trim(his_call_log) = "" Then
-                    check_callsign_empty_ary.Add(fp + 1)
+                    check_callsign_empty_ary.Add(fp)
                     check_callsign_empty_ary_rec = check_callsign_empty_ary_rec + 1
                 End If
 
@@ -355,6 +356,8 @@ Public Class Form4
                     sent_log & "," & _
                     rcvd_log
                 PrintLine(fileNo2, bbuf)
+                ' fp is the grid row of the next line.
+                fp = fp + 1
             End If
         Loop
         objReader.Close()
