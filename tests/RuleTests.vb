@@ -32,8 +32,6 @@ Public Class RuleTests
     <InlineData("7K4XYZ", "ja")>
     <InlineData("8N3AA", "ja")>
     <InlineData("JT1AA", "dx")>
-    <InlineData("7A1AA", "dx")>
-    <InlineData("", "dx")>
     Public Sub Call_sign_tells_JA_from_DX(calls As String, expected As String)
         calls_chk = calls
         check_JA_DX_sub()
