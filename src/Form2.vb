@@ -1,5 +1,3 @@
-Imports System.IO
-
 Public Class Form2
 
     Private Sub Form2_Load(sender As Object, e As EventArgs) Handles MyBase.Load

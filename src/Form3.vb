@@ -1,5 +1,3 @@
-Imports System.IO
-
 Public Class Form3
 
     Private Sub Form3_Load(sender As Object, e As EventArgs) Handles MyBase.Load

@@ -1,5 +1,3 @@
-Imports System.IO
-
 Public Class Form5
 
     Private Sub Form5_Load(sender As Object, e As EventArgs) Handles MyBase.Load

@@ -1,5 +1,3 @@
-Imports System.IO
-
 Public Class Form6
 
     Private Sub Form6_Load(sender As Object, e As EventArgs) Handles MyBase.Load
