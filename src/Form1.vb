@@ -381,6 +381,8 @@ Public Class Form1
                 hhmm_on_log = ""
                 yyyymmdd_off_log = ""
                 hhmm_off_log = ""
+                yyyymmdd_off_adi = ""
+                hhmm_off_adi = ""
 
                 strX = New String() {","}
                 tmp1 = tmp.Split(strX, StringSplitOptions.None)
@@ -537,6 +539,8 @@ Public Class Form1
                         If Trim(hhmm_on_adi) <> "" Then
                             hhmm_on_adi_ = "<time_on:" & Len(hhmm_on_adi).ToString & ">" & hhmm_on_adi & " "
                         End If
+                        yyyymmdd_off_adi_ = ""
+                        hhmm_off_adi_ = ""
                         If Trim(yyyymmdd_off_adi) <> "" Then
                             yyyymmdd_off_adi_ = "<qso_date_off:8>" & yyyymmdd_off_adi & " "
                         End If

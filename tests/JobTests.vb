@@ -78,8 +78,9 @@ Public Class JobTests
         Assert.Equal("<call:6>JA1ABC <gridsquare:4>PM95 <mode:3>FT8 <rst_sent:3>-10 <rst_rcvd:3>-12 " &
                      "<qso_date:8>20240115 <time_on:6>140000 <qso_date_off:8>20240115 <time_off:6>140100 <band:3>20m " &
                      "<freq:9>14.074000 <station_callsign:7>EVVOTEC <my_gridsquare:6>AB12cd <eor>", adif(2))
-        Assert.StartsWith("<call:5>K2XYZ <gridsquare:4>FN31 <mode:4>MFSK <submode:3>JS8 <rst_sent:3>-03 <rst_rcvd:3>-04 <qso_date:8>20240116 <time_on:6>090000 ", adif(3))
-        Assert.EndsWith("<band:3>30m <freq:9>10.136000 <station_callsign:7>EVVOTEC <my_gridsquare:6>AB12cd <tx_pwr:2>5W <name:3>Bob<eor>", adif(3))
+        ' The eleven-field row has no end date and time, and takes none from the row before.
+        Assert.Equal("<call:5>K2XYZ <gridsquare:4>FN31 <mode:4>MFSK <submode:3>JS8 <rst_sent:3>-03 <rst_rcvd:3>-04 <qso_date:8>20240116 <time_on:6>090000 " &
+                     "<band:3>30m <freq:9>10.136000 <station_callsign:7>EVVOTEC <my_gridsquare:6>AB12cd <tx_pwr:2>5W <name:3>Bob<eor>", adif(3))
         Assert.Equal({TooFew}, File.ReadAllLines(Path.Combine(Folder, "Koumoku_fusoku.csv")))
         Assert.Equal({TooMany}, File.ReadAllLines(Path.Combine(Folder, "Koumoku_oosugi.csv")))
         Assert.Empty(File.ReadAllLines(Path.Combine(Folder, "WSJT-X", "DX_Call_Enpty.log")))
