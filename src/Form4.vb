@@ -730,6 +730,7 @@ Public Class Form4
             ' find_ary is ascending, later matches are at least as far down.
             fp4 = find_ary(0)
             DataGridView1.Item(3, find_ary(0)).Style.BackColor = Color.Yellow
+            DataGridView1.Invalidate()
             fp_mae = find_ary(0)
             If fp4 > 2 Then
                 DataGridView1.FirstDisplayedScrollingRowIndex = find_ary(0) - 2
@@ -757,6 +758,7 @@ Public Class Form4
         fpp = fpp + 1
         DataGridView1.Item(3, fp_mae).Style.BackColor = Color.White
         DataGridView1.Item(3, find_ary(fpp)).Style.BackColor = Color.Yellow
+        DataGridView1.Invalidate()
         If fp4 > 2 Then
             DataGridView1.FirstDisplayedScrollingRowIndex = find_ary(fpp) - 2
         Else

@@ -68,23 +68,36 @@ Public Class GridTests
                    End Sub)
     End Sub
 
+    ''' <summary>Whether the call sign cell of the row is painted yellow on the screen.</summary>
+    Private Shared Function PaintedYellow(f As Form4, row As Integer) As Boolean
+        Application.DoEvents()
+        Dim cell = f.DataGridView1.RectangleToScreen(f.DataGridView1.GetCellDisplayRectangle(3, row, False))
+        Using shot As New Bitmap(1, 1)
+            Using g = Graphics.FromImage(shot)
+                g.CopyFromScreen(cell.Right - 4, cell.Top + cell.Height \ 2, 0, 0, shot.Size)
+            End Using
+            Return shot.GetPixel(0, 0).ToArgb() = Color.Yellow.ToArgb()
+        End Using
+    End Function
+
     <Fact>
     Public Sub Search_finds_each_match_in_turn_and_clear_empties_the_box()
         OnUiThread(Sub()
                        Dim f = Grid()
+                       f.Refresh()
                        f.TextBox1.Text = "K1ABC"
                        f.Button1.PerformClick()
                        Assert.Equal("1 / 2", f.Label3.Text)
-                       Assert.Equal(Color.Yellow, f.DataGridView1.Item(3, 0).Style.BackColor)
+                       Assert.True(PaintedYellow(f, 0))
                        f.Button3.PerformClick()
                        Assert.Equal({"2 / 2", "最終まで検索完了"}, {f.Label3.Text, f.Button3.Text})
-                       Assert.Equal({Color.White, Color.Yellow}, {f.DataGridView1.Item(3, 0).Style.BackColor, f.DataGridView1.Item(3, 3).Style.BackColor})
+                       Assert.Equal({False, True}, {PaintedYellow(f, 0), PaintedYellow(f, 3)})
                        Assert.False(f.Button3.Enabled)
                        f.TextBox1.Text = "JA1ABC"
                        GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
                            Invoke(f.TextBox1, {New KeyPressEventArgs(ChrW(Keys.Enter))})
                        Assert.Equal("1 / 1", f.Label3.Text)
-                       Assert.Equal(Color.Yellow, f.DataGridView1.Item(3, 1).Style.BackColor)
+                       Assert.True(PaintedYellow(f, 1))
                        f.Button2.PerformClick()
                        Assert.Equal("", f.TextBox1.Text)
                    End Sub)
