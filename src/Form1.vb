@@ -390,10 +390,10 @@ Public Class Form1
                 ' eleven comma-separated fields and 12 means thirteen.
                 fp4 = tmp1.GetUpperBound(0)
 
-                ' Rows with fewer than eleven fields are copied unchanged to Koumoku_fusoku.csv
-                ' and rows with more than thirteen to Koumoku_oosugi.csv. Neither kind reaches the
-                ' ADIF file.
-                If fp4 < 10 Then
+                ' Rows with fewer than eleven fields, or with twelve, are copied unchanged to
+                ' Koumoku_fusoku.csv and rows with more than thirteen to Koumoku_oosugi.csv. Neither
+                ' kind reaches the ADIF file.
+                If fp4 < 10 Or fp4 = 11 Then
                     koumokusu_fusoku_rec = koumokusu_fusoku_rec + 1
                     koumokusu_flag = 1
                     PrintLine(fileNo4, tmp)

@@ -209,8 +209,7 @@ Public Class Form4
                 Dim buf_ary() As String = buf.Split(tmp_ary, StringSplitOptions.None)
                 fp4 = buf_ary.GetUpperBound(0)
                 ' 11 fields give only the start date and time. 13 fields also give the end date
-                ' and time. With any other count only the four date and time values are reset, and
-                ' the other *_log values keep what the previous line set.
+                ' and time. A line with any other count gives no grid row.
                 If fp4 = 10 Then
                     yyyymmdd_on_log = buf_ary(0)
                     hhmm_on_log = buf_ary(1)
@@ -245,6 +244,8 @@ Public Class Form4
                     buf2 = Microsoft.VisualBasic.Right("0" & buf_ary(1), 2)
                     buf3 = Microsoft.VisualBasic.Right("0" & buf_ary(2), 2)
                     yyyymmdd_on_adi = buf1 & buf2 & buf3
+                Else
+                    Continue Do
                 End If
 
                 If Trim(his_call_log) = "" Then

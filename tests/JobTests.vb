@@ -7,6 +7,7 @@ Public Class JobTests
     Const Blank = "2024-01-15,15:00:00,2024-01-15,15:01:00,,,7.074000,FT8,-01,-02,,,"
     Const TooFew = "2024-01-16,10:00:00,K3AA,FN20,7.074000,FT8,-01,-02,1W,x"
     Const TooMany = "a,b,c,d,e,f,g,h,i,j,k,l,m,n"
+    Const Twelve = "2024-01-16,11:00:00,2024-01-16,11:01:00,K4BB,EM10,7.074000,FT8,-01,-02,1W,x"
 
     <Fact>
     Public Sub Start_and_Exit_menu_end_the_program_with_code_0()
@@ -62,7 +63,7 @@ Public Class JobTests
     <Fact>
     Public Sub Convert_writes_ADIF_routes_bad_rows_and_backs_up()
         OnUiThread(Sub()
-                       Dim f = StartWith(WriteLog(Good1, TooFew, Good2, TooMany,
+                       Dim f = StartWith(WriteLog(Good1, Twelve, TooFew, Good2, TooMany,
                                                   "2024-01-16,09:00:00,K2XYZ,FN31,10.136000,JS8,-03,-04,5W,,Bob"))
                        f.Button1.PerformClick()
                        Assert.Equal({"出力 3 件", "変換終了"}, {f.Label2.Text, f.Label4.Text})
@@ -81,7 +82,7 @@ Public Class JobTests
         ' The eleven-field row has no end date and time, and takes none from the row before.
         Assert.Equal("<call:5>K2XYZ <gridsquare:4>FN31 <mode:4>MFSK <submode:3>JS8 <rst_sent:3>-03 <rst_rcvd:3>-04 <qso_date:8>20240116 <time_on:6>090000 " &
                      "<band:3>30m <freq:9>10.136000 <station_callsign:7>EVVOTEC <my_gridsquare:6>AB12cd <tx_pwr:2>5W <name:3>Bob<eor>", adif(3))
-        Assert.Equal({TooFew}, File.ReadAllLines(Path.Combine(Folder, "Koumoku_fusoku.csv")))
+        Assert.Equal({Twelve, TooFew}, File.ReadAllLines(Path.Combine(Folder, "Koumoku_fusoku.csv")))
         Assert.Equal({TooMany}, File.ReadAllLines(Path.Combine(Folder, "Koumoku_oosugi.csv")))
         Assert.Empty(File.ReadAllLines(Path.Combine(Folder, "WSJT-X", "DX_Call_Enpty.log")))
         Dim copies = Directory.GetFiles(Path.Combine(Folder, "BackUp", "WSJT-X"), "*", SearchOption.AllDirectories)
