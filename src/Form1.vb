@@ -210,6 +210,10 @@ Public Class Form1
     ''' </summary>
     Private Sub save_posi_Form1()
 
+        ' A minimized window reports an off-screen position and a tiny size, so the last saved
+        ' position is kept.
+        If Me.WindowState = FormWindowState.Minimized Then Exit Sub
+
         Form1_Top = Me.Top.ToString
         Form1_Left = Me.Left.ToString
         Form1_Height = Me.Height.ToString

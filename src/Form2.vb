@@ -55,6 +55,10 @@ Public Class Form2
 
     Private Sub save_posi_Form()
 
+        ' A minimized window reports an off-screen position and a tiny size, so the last saved
+        ' position is kept.
+        If Me.WindowState = FormWindowState.Minimized Then Exit Sub
+
         Form2_Top = Me.Top.ToString
         Form2_Left = Me.Left.ToString
         Form2_Height = Me.Height.ToString

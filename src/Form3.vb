@@ -55,6 +55,10 @@ Public Class Form3
 
     Private Sub save_posi_Form()
 
+        ' A minimized window reports an off-screen position and a tiny size, so the last saved
+        ' position is kept.
+        If Me.WindowState = FormWindowState.Minimized Then Exit Sub
+
         Form3_Top = Me.Top.ToString
         Form3_Left = Me.Left.ToString
         Form3_Height = Me.Height.ToString

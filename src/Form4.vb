@@ -489,6 +489,9 @@ Public Class Form4
     End Sub
 
     Private Sub save_posi_Form4()
+        ' A minimized window reports an off-screen position and a tiny size, so the last saved
+        ' position is kept.
+        If Me.WindowState = FormWindowState.Minimized Then Exit Sub
         Form4_Top = Me.Top.ToString
         Form4_Left = Me.Left.ToString
         Form4_Height = Me.Height.ToString

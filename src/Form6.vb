@@ -55,6 +55,10 @@ Public Class Form6
 
     Private Sub save_posi_Form()
 
+        ' A minimized window reports an off-screen position and a tiny size, so the last saved
+        ' position is kept.
+        If Me.WindowState = FormWindowState.Minimized Then Exit Sub
+
         Form6_Top = Me.Top.ToString
         Form6_Left = Me.Left.ToString
         Form6_Height = Me.Height.ToString

@@ -63,6 +63,10 @@ Public Class Form7
 
     Private Sub save_posi_Form()
 
+        ' A minimized window reports an off-screen position and a tiny size, so the last saved
+        ' position is kept.
+        If Me.WindowState = FormWindowState.Minimized Then Exit Sub
+
         Form7_Top = Me.Top.ToString
         Form7_Left = Me.Left.ToString
         Form7_Height = Me.Height.ToString
