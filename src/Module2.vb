@@ -23,8 +23,7 @@ Module Module2
         ' matching branch wins, and a path matching none copies nothing.
         If InStr(in_name, "\WSJT-X\") > 0 Then
 
-            ' Only the log itself is checked. If its companion is missing, the second copy throws
-            ' after the log has already been copied.
+            ' The companion ADIF file is copied only when it exists beside the log.
             If System.IO.File.Exists(in_name) Then
                 '"C:\Users\<user>\AppData\Local\WSJT-X\wsjtx.log"
                 file_name_in = in_name
@@ -45,7 +44,9 @@ Module Module2
                 ' Every ".log" in the path is replaced, so "wsjtx.log" becomes "wsjtx_log.adi".
                 file_name_in_ = Replace(in_name, ".log", "_log.adi")
                 file_name_out_ = strPath & "BackUp\WSJT-X\" & today_ & "\" & "wsjtx_log.adi"
-                System.IO.File.Copy(file_name_in_, file_name_out_, True)
+                If System.IO.File.Exists(file_name_in_) Then
+                    System.IO.File.Copy(file_name_in_, file_name_out_, True)
+                End If
             End If
 
         ElseIf InStr(in_name, "\JTDX\") > 0 Then
@@ -65,7 +66,9 @@ Module Module2
                 file_name_in2_ = in_name
                 file_name_in2_ = Replace(in_name, ".log", "_log.adi")
                 file_name_out2_ = strPath & "BackUp\JTDX\" & today_ & "\" & "wsjtx_log.adi"
-                System.IO.File.Copy(file_name_in2_, file_name_out2_, True)
+                If System.IO.File.Exists(file_name_in2_) Then
+                    System.IO.File.Copy(file_name_in2_, file_name_out2_, True)
+                End If
             End If
 
         ElseIf InStr(in_name, "\JS8Call\") > 0 Then
@@ -85,7 +88,9 @@ Module Module2
                 file_name_in3_ = in_name
                 file_name_in3_ = Replace(in_name, ".log", "_log.adi")
                 file_name_out3_ = strPath & "BackUp\JS8Call\" & today_ & "\" & "js8call_log.adi"
-                System.IO.File.Copy(file_name_in3_, file_name_out3_, True)
+                If System.IO.File.Exists(file_name_in3_) Then
+                    System.IO.File.Copy(file_name_in3_, file_name_out3_, True)
+                End If
             End If
         End If
     End Sub
