@@ -715,6 +715,11 @@ Public Class Form4
         Label3.Text = ""
 
         Me.Text = " wsjtx_log_to_adi ver " & ver & Space(20) & "@EVVOTEC"
+        ' The mark of the previous search is taken off first.
+        If find_fp > 0 Then
+            DataGridView1.Item(3, fp_mae).Style.BackColor = Color.White
+            DataGridView1.Invalidate()
+        End If
         find_ary.Clear()
 
         fp = 1
