@@ -204,9 +204,7 @@ Public Class Form4
             hhmm_off_log = ""
             ' Blank lines are skipped and give no grid row.
             If Not Trim(tmp) = "" Then
-                Dim tmp_ary() As String = {","}
-                Dim buf As String = tmp
-                Dim buf_ary() As String = buf.Split(tmp_ary, StringSplitOptions.None)
+                Dim buf_ary() As String = tmp.Split(New String() {","}, StringSplitOptions.None)
                 fp4 = buf_ary.GetUpperBound(0)
                 ' 11 fields give only the start date and time. 13 fields also give the end date
                 ' and time. A line with any other count gives no grid row.
@@ -237,9 +235,7 @@ Public Class Form4
                     comments_log = buf_ary(11)
                     his_name_log = buf_ary(12)
 
-                    Dim tmp_ary1() As String = {"-"}
-                    buf = yyyymmdd_on_log
-                    buf_ary = buf.Split(tmp_ary1, StringSplitOptions.None)
+                    buf_ary = yyyymmdd_on_log.Split(New String() {"-"}, StringSplitOptions.None)
                     buf1 = buf_ary(0)
                     buf2 = Microsoft.VisualBasic.Right("0" & buf_ary(1), 2)
                     buf3 = Microsoft.VisualBasic.Right("0" & buf_ary(2), 2)
@@ -257,9 +253,7 @@ Public Class Form4
                 ' e.g. "7.074000" becomes "   7.074000 ". Right keeps only the last 4 characters
                 ' of the whole-number part.
                 If InStr(freq_log, ".") > 0 Then
-                    Dim tmp_ary2() As String = {"."}
-                    buf = freq_log
-                    buf_ary = buf.Split(tmp_ary2, StringSplitOptions.None)
+                    buf_ary = freq_log.Split(New String() {"."}, StringSplitOptions.None)
                     buf0 = buf_ary(0)
                     buf1 = buf_ary(1)
                     buf0 = Microsoft.VisualBasic.Right("    " & buf0, 4)
@@ -290,9 +284,7 @@ Public Class Form4
                 ' "KH0/JA1ABC" becomes "KH0". When both sides are the same length, the right side
                 ' is kept. Only the first two parts are looked at.
                 If InStr(calls_chk, "/") Then
-                    Dim tmp_ary4() As String = {"/"}
-                    buf = calls_chk
-                    buf_ary = buf.Split(tmp_ary4, StringSplitOptions.None)
+                    buf_ary = calls_chk.Split(New String() {"/"}, StringSplitOptions.None)
                     call_l = buf_ary(0)
                     call_r = buf_ary(1)
                     If Len(call_l) < Len(call_r) Then
@@ -370,9 +362,6 @@ Public Class Form4
     ''' and columns first.
     ''' </summary>
     Private Sub disp_1st_qso_log_sub()
-        Dim buf, buf1 As String
-        Dim win_st As FormWindowState
-
         DataGridView1.Visible = False
         DataGridView1.DefaultCellStyle.Font = New Font("MSゴシック", 9)
 
@@ -383,13 +372,10 @@ Public Class Form4
             DataGridView1.Refresh()
         End If
 
-        DataGridView1_cell_width_initial = "50,75,50,100,80,40,35,35"
         ' The saved width list must hold at least 8 comma-separated numbers, because one is read
         ' for each of the 8 columns below.
         If Trim(DataGridView1_cell_width) = "" Then DataGridView1_cell_width = DataGridView1_cell_width_initial
-        Dim tmp_ary() As String = {","}
-        buf = DataGridView1_cell_width
-        Dim buf_ary() As String = buf.Split(tmp_ary, StringSplitOptions.None)
+        Dim buf_ary() As String = DataGridView1_cell_width.Split(New String() {","}, StringSplitOptions.None)
 
         TB.Columns.Add("No", Type.GetType("System.String"))
         TB.Columns.Add("Date", Type.GetType("System.String"))
@@ -406,14 +392,11 @@ Public Class Form4
         fileName4 = strPath & "wsjtx_log_tmp.csv"
         If System.IO.File.Exists(fileName4) = True Then
             Dim tmp_ary1(7) As String
-            fileName10 = strPath & "wsjtx_log_tmp.csv"
-            Dim objReader1 As New System.IO.StreamReader(fileName10, System.Text.Encoding.Default)
+            Dim objReader1 As New System.IO.StreamReader(fileName4, System.Text.Encoding.Default)
             ffp = 1
             Do Until objReader1.Peek() = -1
                 tmp = objReader1.ReadLine()
-                Dim tmp_ary2() As String = {","}
-                buf = tmp
-                Dim buf_ary1() As String = buf.Split(tmp_ary2, StringSplitOptions.None)
+                Dim buf_ary1() As String = tmp.Split(New String() {","}, StringSplitOptions.None)
                 ' Row numbers are padded to 4 characters so that sorting the string column keeps
                 ' numeric order up to 9999, e.g. 7 becomes "   7".
                 tmp_ary1(0) = Microsoft.VisualBasic.Right("    " & ffp.ToString, 4)
@@ -438,9 +421,8 @@ Public Class Form4
                 DataGridView1.Columns(i).Width = buf_ary(i)
             Next
 
-            win_st = Me.WindowState
             ' Scrolls to the newest contact only when the window is in the normal state.
-            If win_st = FormWindowState.Normal Then
+            If Me.WindowState = FormWindowState.Normal Then
                 DataGridView1.FirstDisplayedScrollingRowIndex = DataGridView1.Rows.Count - 1
             End If
 
