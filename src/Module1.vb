@@ -201,7 +201,6 @@ Module Module1
         Dim tmp1 As String
         Dim dt As DateTime
         Dim dt1, dt2 As DateTimeOffset
-        Dim buf1, buf2, buf3 As String
 
         ' ymd_utc and hhmm_utc must form text that DateTime.Parse accepts under the current
         ' culture, such as yyyy/MM/dd and HH:mm. Otherwise Parse throws.
@@ -216,11 +215,8 @@ Module Module1
 
         tmp1 = dt2.ToString("yyyy/MM/dd HH:mm") '
         ' The "/" in these patterns is replaced by the current culture's date separator.
-        buf1 = dt2.ToString("yyyy/MM/dd") ' 日付部分を短い形式 （暦年、2010/01/01）
-        buf2 = dt2.ToString("HH:mm") ' 時間の部分をロケール別の形式（UTC時刻時分秒、hh:mm形式）
-
-        ymd_jst = buf1
-        hhmm_jst = buf2
+        ymd_jst = dt2.ToString("yyyy/MM/dd") ' 日付部分を短い形式 （暦年、2010/01/01）
+        hhmm_jst = dt2.ToString("HH:mm") ' 時間の部分をロケール別の形式（UTC時刻時分秒、hh:mm形式）
 
     End Sub
 
@@ -229,7 +225,6 @@ Module Module1
         Dim tmp1 As String
         Dim dt As DateTime
         Dim dt1, dt2 As DateTimeOffset
-        Dim ymd_buf, hhmm_buf As String
 
         tmp1 = ymd_jst & " " & hhmm_jst & ":00"
         dt = DateTime.Parse(tmp1) ' DateTime
@@ -245,11 +240,8 @@ Module Module1
         buf3 = dt2.ToString("G") ' 日付と時間の情報をローカル時間に変換後の形式
 
         tmp1 = dt2.ToString("yyyy/MM/dd HH:mm") '
-        ymd_buf = dt2.ToString("yyyy/MM/dd") ' 日付部分を短い形式 （暦年、2010/01/01）
-        hhmm_buf = dt2.ToString("HH:mm") ' 時間の部分をロケール別の形式（UTC時刻時分秒、hh:mm形式）
-
-        ymd_utc = ymd_buf
-        hhmm_utc = hhmm_buf
+        ymd_utc = dt2.ToString("yyyy/MM/dd") ' 日付部分を短い形式 （暦年、2010/01/01）
+        hhmm_utc = dt2.ToString("HH:mm") ' 時間の部分をロケール別の形式（UTC時刻時分秒、hh:mm形式）
 
     End Sub
 
