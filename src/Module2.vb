@@ -10,10 +10,10 @@ Module Module2
         tmp1 = CType(Now.Year, String)
         ' Prefixing "0" and keeping the right two characters pads every part: 7 gives "07", 12
         ' stays "12", so the stamp sorts as text.
-        tmp2 = Right("0" & CType(Now.Month, String), 2)
-        tmp3 = Right("0" & CType(Now.Day, String), 2)
-        tmp4 = Right("0" & CType(Now.Hour, String), 2)
-        tmp5 = Right("0" & CType(Now.Minute, String), 2)
+        tmp2 = Right("0" & Now.Month, 2)
+        tmp3 = Right("0" & Now.Day, 2)
+        tmp4 = Right("0" & Now.Hour, 2)
+        tmp5 = Right("0" & Now.Minute, 2)
 
         ' The stamp only goes down to the minute, so a second backup in the same minute reuses
         ' this folder, and the True flag on each copy overwrites the earlier files.
@@ -107,10 +107,10 @@ Module Module2
 
         tmp = CType(DateTime.Now, String)
         tmp1 = CType(Now.Year, String)
-        tmp2 = Right("0" & CType(Now.Month, String), 2)
-        tmp3 = Right("0" & CType(Now.Day, String), 2)
-        tmp4 = Right("0" & CType(Now.Hour, String), 2)
-        tmp5 = Right("0" & CType(Now.Minute, String), 2)
+        tmp2 = Right("0" & Now.Month, 2)
+        tmp3 = Right("0" & Now.Day, 2)
+        tmp4 = Right("0" & Now.Hour, 2)
+        tmp5 = Right("0" & Now.Minute, 2)
 
         today_ = tmp1 & tmp2 & tmp3 & "_" & tmp4 & tmp5
 
