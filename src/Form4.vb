@@ -7,11 +7,11 @@ Public Class Form4
     ''' Stays 0 until disp_1st_qso_log_sub has filled the grid. Back_sub saves column widths only
     ''' when this is 1, so widths are never read from an empty grid.
     ''' </summary>
-    Dim DataGridView1_diap_flag As Integer
+    Dim DataGridView1_disp_flag As Integer
 
     Dim DataGridView1_Widths(9) As Integer
     Dim DataGridView1_Width_now(9) As Integer
-    Dim DataGridView1_Widths_ColumnWidthChenged(9) As Integer
+    Dim DataGridView1_Widths_ColumnWidthChanged(9) As Integer
     Dim DataGridView1_width_new As Integer
     Dim DataGridView1_width_old As Integer
     Dim wsjtx_log_last_QSO_data_str_ary(7) As String
@@ -157,7 +157,7 @@ Public Class Form4
             c.SortMode = DataGridViewColumnSortMode.Automatic
         Next
 
-        DataGridView1_diap_flag = 0
+        DataGridView1_disp_flag = 0
         ' Both the rows and the columns must be cleared here. Adding a column named "No" again
         ' would throw on the duplicate name.
         TB.Clear()
@@ -434,7 +434,7 @@ Public Class Form4
 
         DataGridView1.Visible = True
         ' From here on, Back_sub may save the column widths.
-        DataGridView1_diap_flag = 1
+        DataGridView1_disp_flag = 1
         TextBox1.Focus()
     End Sub
 
@@ -499,7 +499,7 @@ Public Class Form4
         End If
         ' Widths are saved in column order 0 to 7, the same order disp_1st_qso_log_sub reads them
         ' back.
-        If DataGridView1_diap_flag = 1 Then
+        If DataGridView1_disp_flag = 1 Then
             fp0 = DataGridView1.Columns.Item(0).Width
             DataGridView1_cell_width = fp0.ToString
             For i = 1 To 6
