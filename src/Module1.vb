@@ -198,14 +198,12 @@ Module Module1
 
     Sub UTC_to_JST_sub()
 
-        Dim tmp1 As String
         Dim dt As DateTime
         Dim dt1, dt2 As DateTimeOffset
 
         ' ymd_utc and hhmm_utc must form text that DateTime.Parse accepts under the current
         ' culture, such as yyyy/MM/dd and HH:mm. Otherwise Parse throws.
-        tmp1 = ymd_utc & " " & hhmm_utc & ":00"
-        dt = DateTime.Parse(tmp1) ' DateTime
+        dt = DateTime.Parse(ymd_utc & " " & hhmm_utc & ":00") ' DateTime
 
         ' The UTC time is given an offset of -9 hours, so ToUniversalTime adds 9 hours. 23:30 UTC
         ' becomes 08:30 on the next day. dt2 therefore holds JST, and that is what goes to ymd_jst
@@ -213,7 +211,6 @@ Module Module1
         dt1 = New DateTimeOffset(dt, New System.TimeSpan(-9, 0, 0)) ' DateTimeOffset　（ＵＴＣ そのもの）
         dt2 = dt1.ToUniversalTime() ' DateTimeOffset　（ＵＴＣ そのもの）
 
-        tmp1 = dt2.ToString("yyyy/MM/dd HH:mm") '
         ' The "/" in these patterns is replaced by the current culture's date separator.
         ymd_jst = dt2.ToString("yyyy/MM/dd") ' 日付部分を短い形式 （暦年、2010/01/01）
         hhmm_jst = dt2.ToString("HH:mm") ' 時間の部分をロケール別の形式（UTC時刻時分秒、hh:mm形式）
@@ -222,12 +219,10 @@ Module Module1
 
     Sub JST_to_UTC_sub()
 
-        Dim tmp1 As String
         Dim dt As DateTime
         Dim dt1, dt2 As DateTimeOffset
 
-        tmp1 = ymd_jst & " " & hhmm_jst & ":00"
-        dt = DateTime.Parse(tmp1) ' DateTime
+        dt = DateTime.Parse(ymd_jst & " " & hhmm_jst & ":00") ' DateTime
 
         ' Giving the JST time an offset of +9 hours makes ToUniversalTime subtract 9 hours. 08:30
         ' JST becomes 23:30 UTC on the day before.
@@ -239,7 +234,6 @@ Module Module1
         buf2 = dt2.ToString("t") ' 時間部分を短い形式 （jst 時分秒 hh:mm形式）
         buf3 = dt2.ToString("G") ' 日付と時間の情報をローカル時間に変換後の形式
 
-        tmp1 = dt2.ToString("yyyy/MM/dd HH:mm") '
         ymd_utc = dt2.ToString("yyyy/MM/dd") ' 日付部分を短い形式 （暦年、2010/01/01）
         hhmm_utc = dt2.ToString("HH:mm") ' 時間の部分をロケール別の形式（UTC時刻時分秒、hh:mm形式）
 
