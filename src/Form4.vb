@@ -815,10 +815,7 @@ Public Class Form4
                     cellArray.Add(DataGridView1.Item(j, i).Value.ToString())
 
                 Next
-                Dim row As String()
-                row = cellArray.ToArray()
-                Dim csvRow As String = String.Join(",", row)
-                csvWriter.WriteLine(csvRow)
+                csvWriter.WriteLine(String.Join(",", cellArray.ToArray()))
 
             Next
         End Using
